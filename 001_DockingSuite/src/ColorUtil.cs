@@ -9,6 +9,37 @@ namespace DockingSuite
         public ColorUtil() { }
 
         /// <summary>
+        /// Converts a colour from HSL space to RGB space.
+        /// </summary>
+        /// <param name="hsl">The colour in HSL space.</param>
+        /// <returns>The same colour in RGB space.</returns>
+        public static System.Drawing.Color HSL_to_RGB(HSL hsl)
+        {
+            double r = hsl.L, g = hsl.L, b = hsl.L;
+
+            if (hsl.S != 0)
+            {
+                double q = (hsl.L < 0.5) ? hsl.L * (1 + hsl.S) : hsl.L + hsl.S - hsl.L * hsl.S;
+                double p = 2 * hsl.L - q;
+                r = HueToChannel(p, q, hsl.H + 1.0 / 3);
+                g = HueToChannel(p, q, hsl.H);
+                b = HueToChannel(p, q, hsl.H - 1.0 / 3);
+            }
+            return System.Drawing.Color.FromArgb((int)System.Math.Round(r * 255),
+                (int)System.Math.Round(g * 255), (int)System.Math.Round(b * 255));
+        }
+
+        private static double HueToChannel(double p, double q, double t)
+        {
+            if (t < 0) t += 1;
+            if (t > 1) t -= 1;
+            if (t < 1.0 / 6) return p + (q - p) * 6 * t;
+            if (t < 1.0 / 2) return q;
+            if (t < 2.0 / 3) return p + (q - p) * (2.0 / 3 - t) * 6;
+            return p;
+        }
+
+        /// <summary>
         /// The HSL class holds the information related to a color
         /// in that space.
         /// </summary>

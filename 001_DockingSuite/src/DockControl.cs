@@ -308,6 +308,8 @@ namespace DockingSuite
             newPanel.FloatingWidth = panel.FloatingWidth;
             newPanel.FloatingHeight = panel.FloatingHeight;            
             newPanel.Controls.Add(this);
+            newPanel.layoutInfo = layout;
+            layout.FloatingPanels.Add(newPanel);
 
             newPanel.floatForm = DockPanel.CreateFloatingForm(ctrl as Form, layout, newPanel, font,
                 newPanel.FloatingWidth, newPanel.FloatingHeight);

@@ -27,14 +27,14 @@ Partial Public Class Form1
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Both tile bitmaps are checked before newDoc runs, because newDoc opens them from disk.
-        If Not System.IO.File.Exists(Application.StartupPath & "\tiles\m1.bmp") Then
+        If Not System.IO.File.Exists(Application.StartupPath & "/tiles/m1.bmp") Then
             MessageBox.Show("The main tile strip 'm1.bmp' is missing. DungeonArt must have this bitmap to operate. Please, reinstall the program to replace this file or create a new one and name it 'm1.bmp' and place it in the tiles directory.", "DungeonArt-[Missing tile strip]", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             ' End follows so the process stops here instead of going on with the rest of Load.
             Me.Close()
             End
         End If
-        If Not System.IO.File.Exists(Application.StartupPath & "\tiles\m2.bmp") Then
-            MessageBox.Show("The default brush 'm2.bmp' is missing. DungeonArt must have this bitmap to operate. Please, reinstall the program to replace this file or create a new one and name it 'm1.bmp' and place it in the tiles directory.", "DungeonArt-[Missing tile strip]", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        If Not System.IO.File.Exists(Application.StartupPath & "/tiles/m2.bmp") Then
+            MessageBox.Show("The default brush 'm2.bmp' is missing. DungeonArt must have this bitmap to operate. Please, reinstall the program to replace this file or create a new one and name it 'm2.bmp' and place it in the tiles directory.", "DungeonArt-[Missing tile strip]", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Me.Close()
             End
         End If
@@ -62,15 +62,15 @@ Partial Public Class Form1
         BG = New Bitmap(Width, Height)
         ' SMap must be loaded before ResetBox, because the selection box is drawn over the strip
         ' image.
-        SMap = New Bitmap(Application.StartupPath & "\tiles\m1.bmp")
+        SMap = New Bitmap(Application.StartupPath & "/tiles/m1.bmp")
         Main.LoadImage(Strip, SMap)
         Call ResetBox()
         DoRange()
-        MB = New Bitmap(Application.StartupPath & "\tiles\m2.bmp")
+        MB = New Bitmap(Application.StartupPath & "/tiles/m2.bmp")
         Main.LoadMainImage(Pre, MB)
         ' The brush and the texture come from the same file but are separate bitmaps, so changing
         ' one does not change the other.
-        TX = New Bitmap(Application.StartupPath & "\tiles\m2.bmp")
+        TX = New Bitmap(Application.StartupPath & "/tiles/m2.bmp")
         Main.LoadMainImage(tex, TX)
         Dim Graphic As Graphics
         Graphic = Graphics.FromImage(Umap)

@@ -597,7 +597,7 @@ Partial Public Class Form1
     End Function 'ALPHA BRUSH!
 
     Private Sub ResetLib()
-        DAFunk.GetCollectionOfBitmaps(Lst_Lib, (Application.StartupPath & "\tiles\"))
+        DAFunk.GetCollectionOfBitmaps(Lst_Lib, (Application.StartupPath & "/tiles/"))
 
     End Sub
 
@@ -608,7 +608,7 @@ Partial Public Class Form1
             Dim StripFile As String
             ' List entries must be bare file names: the tiles folder and the .bmp extension are
             ' added here, and ResetLib reads the same folder.
-            StripFile = (Application.StartupPath & "\tiles\") & Lst_Lib.SelectedItem & ".bmp"
+            StripFile = (Application.StartupPath & "/tiles/") & Lst_Lib.SelectedItem & ".bmp"
             SMap = New Bitmap(StripFile)
             ' StripUmap is kept the same size as the sheet.
             StripUmap = New Bitmap(SMap.Width, SMap.Height)
