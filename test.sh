@@ -8,7 +8,7 @@ dotnet build DungeonArt.sln -nologo -v quiet || exit 1
 # The runner is copied next to DungeonArt's tests, so that Application.StartupPath is the folder
 # that holds the tiles and libuser32.so, as it is for DungeonArt.exe.
 bin=002_DungeonArt/tests/bin/Debug/net48
-export PATH="$PWD/stubs:$PATH" MONO_IOMAP=all DUNGEONART_OPENED="$PWD/$bin/opened.txt"
+export PATH="$PWD/stubs:$PATH" DUNGEONART_OPENED="$PWD/$bin/opened.txt"
 xml="$bin/results.xml"
 rm -f "$xml"
 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$bin/xunit.console.exe" \

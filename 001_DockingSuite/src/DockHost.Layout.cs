@@ -130,6 +130,16 @@ namespace DockingSuite
 			Invalidate();
 		}
 
+		/// <summary>
+		/// Stop the auto-hide timer with the host, so it doesn't tick on a disposed host.
+		/// </summary>
+		protected override void Dispose(bool disposing)
+		{
+			if(disposing)
+				autoHideTimer.Dispose();
+			base.Dispose(disposing);
+		}
+
 		// Sets the host's size across its side of the form: the width of a Left or Right host,
 		// the height of a Top or Bottom one.
 		private void SetAcrossSize(int size)

@@ -63,15 +63,15 @@ Partial Public Class Form1
         ' SMap must be loaded before ResetBox, because the selection box is drawn over the strip
         ' image.
         SMap = New Bitmap(Application.StartupPath & "/tiles/m1.bmp")
-        Main.LoadImage(Strip, SMap)
+        DungeonArt.Main.LoadImage(Strip, SMap)
         Call ResetBox()
         DoRange()
         MB = New Bitmap(Application.StartupPath & "/tiles/m2.bmp")
-        Main.LoadMainImage(Pre, MB)
+        DungeonArt.Main.LoadMainImage(Pre, MB)
         ' The brush and the texture come from the same file but are separate bitmaps, so changing
         ' one does not change the other.
         TX = New Bitmap(Application.StartupPath & "/tiles/m2.bmp")
-        Main.LoadMainImage(tex, TX)
+        DungeonArt.Main.LoadMainImage(tex, TX)
         Dim Graphic As Graphics
         Graphic = Graphics.FromImage(Umap)
         Graphic.Clear(Color.Transparent)
@@ -146,7 +146,7 @@ Partial Public Class Form1
             Graphic.DrawImage(SMap, New Rectangle(0, 0, MainRect.Width, MainRect.Height), MainRect, GraphicsUnit.Pixel)
             ' Magenta in the strip becomes transparent in the brush.
             MB.MakeTransparent(Color.Magenta)
-            Main.LoadMainImage(Pre, MB)
+            DungeonArt.Main.LoadMainImage(Pre, MB)
             ' A new brush starts at full opacity.
             cbo_Alpha.Text = "100%"
             Graphic.Dispose()
@@ -164,7 +164,7 @@ Partial Public Class Form1
             Graphic = Graphics.FromImage(TX)
             Graphic.DrawImage(SMap, New Rectangle(0, 0, MainRect.Width, MainRect.Height), MainRect, GraphicsUnit.Pixel)
             TX.MakeTransparent(Color.Magenta)
-            Main.LoadMainImage(tex, TX)
+            DungeonArt.Main.LoadMainImage(tex, TX)
             Cbo_TexAlpha.Text = "100%"
             Graphic.Dispose()
         Catch

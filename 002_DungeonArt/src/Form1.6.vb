@@ -415,7 +415,7 @@ Partial Public Class Form1
     Private Sub Mnu_PreMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mnu_PreMap.Click
 
         ' A copy, so the preview window keeps this state while drawing goes on.
-        Main.Output = New Bitmap(BG)
+        DungeonArt.Main.Output = New Bitmap(BG)
 
         Dim ShowPre As New frmPre
         ShowPre.Show()
@@ -503,7 +503,7 @@ Partial Public Class Form1
         ' grid cells.
         MB = New Bitmap(DAFunk.RotateBitmap(MB))
         MB.MakeTransparent(Color.Magenta)
-        Main.LoadMainImage(Pre, MB)
+        DungeonArt.Main.LoadMainImage(Pre, MB)
         GW = MB.Width
         GH = MB.Height
 
@@ -512,7 +512,7 @@ Partial Public Class Form1
     Private Sub Cmd_Mirror_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_Mirror.Click
         MB = New Bitmap(DAFunk.MirrorBitmap(MB))
         MB.MakeTransparent(Color.Magenta)
-        Main.LoadMainImage(Pre, MB)
+        DungeonArt.Main.LoadMainImage(Pre, MB)
         GW = MB.Width
         GH = MB.Height
     End Sub
@@ -521,7 +521,7 @@ Partial Public Class Form1
 
         MB = New Bitmap(DAFunk.FlipBitmap(MB))
         MB.MakeTransparent(Color.Magenta)
-        Main.LoadMainImage(Pre, MB)
+        DungeonArt.Main.LoadMainImage(Pre, MB)
         GW = MB.Width
         GH = MB.Height
 
@@ -613,7 +613,7 @@ Partial Public Class Form1
             ' StripUmap is kept the same size as the sheet.
             StripUmap = New Bitmap(SMap.Width, SMap.Height)
             StripUmap.MakeTransparent(Color.Transparent)
-            Main.LoadImage(Strip, SMap)
+            DungeonArt.Main.LoadImage(Strip, SMap)
 
             ' A missing file or no selection ends in the Catch silently; if the Bitmap could not
             ' be created the previous sheet stays loaded.

@@ -5,6 +5,7 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
+using System.Text;
 using System.Windows.Forms;
 
 namespace DotNetWidgets
@@ -44,9 +45,9 @@ namespace DotNetWidgets
         }
 
         /// <summary>
-        /// The form whose menu the provider draws. When the form loads, every draw-special item
-        /// of its menu is (re)hooked, so items added to their parents after SetDrawSpecial are
-        /// drawn too.
+        /// The form whose menu the provider draws. When the form loads, the provider walks the
+        /// form's Menu and makes sure every draw-special item in it is owner drawn and hooked to
+        /// it once (code run between SetDrawSpecial and Load may have turned OwnerDraw off).
         /// </summary>
         [DefaultValue(null)]
         public Form OwnerForm
@@ -133,12 +134,54 @@ namespace DotNetWidgets
 
         private static StringFormat TextFormat(bool topLevel)
         {
+            // The mnemonic is drawn by DrawMenuText: libgdiplus drops the HotkeyPrefix.Show
+            // underline at some font sizes (8.25 pt among them).
             StringFormat sf = new StringFormat();
-            sf.HotkeyPrefix = System.Drawing.Text.HotkeyPrefix.Show;
+            sf.HotkeyPrefix = System.Drawing.Text.HotkeyPrefix.None;
             sf.LineAlignment = StringAlignment.Center;
             sf.Alignment = topLevel ? StringAlignment.Center : StringAlignment.Near;
             sf.FormatFlags = StringFormatFlags.NoWrap;
             return sf;
+        }
+
+        // The text without its & prefixes ("&&" stands for "&"); mnemonic is the index in it of
+        // the character after the first single &, or -1.
+        private static string StripMnemonic(string text, out int mnemonic)
+        {
+            mnemonic = -1;
+            StringBuilder sb = new StringBuilder(text.Length);
+            for (int i = 0; i < text.Length; i++)
+            {
+                if (text[i] == '&' && i + 1 < text.Length)
+                {
+                    i++;
+                    if (text[i] != '&' && mnemonic < 0)
+                        mnemonic = sb.Length;
+                }
+                sb.Append(text[i]);
+            }
+            return sb.ToString();
+        }
+
+        // Draws a menu item's text with its mnemonic character underlined.
+        private static void DrawMenuText(Graphics g, string text, Font font, Brush brush, Rectangle r, bool topLevel)
+        {
+            int mnemonic;
+            string plain = StripMnemonic(text ?? "", out mnemonic);
+            using (StringFormat sf = TextFormat(topLevel))
+            {
+                g.DrawString(plain, font, brush, r, sf);
+                if (mnemonic < 0 || char.IsWhiteSpace(plain[mnemonic])) return;
+                sf.SetMeasurableCharacterRanges(new[] { new CharacterRange(mnemonic, 1) });
+                Region[] regions = g.MeasureCharacterRanges(plain, font, r, sf);
+                RectangleF c = regions[0].GetBounds(g);
+                foreach (Region region in regions) region.Dispose();
+                FontFamily family = font.FontFamily;
+                float ascent = font.GetHeight(g) * family.GetCellAscent(font.Style) / family.GetLineSpacing(font.Style);
+                int y = (int)Math.Round(c.Top + ascent) + 2;
+                using (Pen pen = new Pen(brush))
+                    g.DrawLine(pen, (int)Math.Round(c.Left), y, (int)Math.Round(c.Right) - 1, y);
+            }
         }
 
         private static bool IsSeparator(MenuItem item)
@@ -154,7 +197,8 @@ namespace DotNetWidgets
             {
                 using (StringFormat sf = TextFormat(true))
                 {
-                    SizeF s = e.Graphics.MeasureString(item.Text ?? "", font, PointF.Empty, sf);
+                    int mnemonic;
+                    SizeF s = e.Graphics.MeasureString(StripMnemonic(item.Text ?? "", out mnemonic), font, PointF.Empty, sf);
                     e.ItemWidth = (int)Math.Ceiling(s.Width) + 8;
                     e.ItemHeight = Math.Max(SystemInformation.MenuHeight, (int)Math.Ceiling(s.Height) + 4);
                 }
@@ -168,7 +212,8 @@ namespace DotNetWidgets
             }
             using (StringFormat sf = TextFormat(false))
             {
-                SizeF s = e.Graphics.MeasureString(item.Text ?? "", font, PointF.Empty, sf);
+                int mnemonic;
+                SizeF s = e.Graphics.MeasureString(StripMnemonic(item.Text ?? "", out mnemonic), font, PointF.Empty, sf);
                 e.ItemWidth = ImageColumn + TextGap + (int)Math.Ceiling(s.Width) + RightGap;
                 e.ItemHeight = Math.Max(ItemHeight, (int)Math.Ceiling(s.Height) + 6);
             }
@@ -188,8 +233,7 @@ namespace DotNetWidgets
                 g.FillRectangle(SystemBrushes.Menu, r);
                 if (selected && enabled)
                     DrawHighlight(g, r);
-                using (StringFormat sf = TextFormat(true))
-                    g.DrawString(item.Text ?? "", font, enabled ? SystemBrushes.MenuText : SystemBrushes.GrayText, r, sf);
+                DrawMenuText(g, item.Text, font, enabled ? SystemBrushes.MenuText : SystemBrushes.GrayText, r, true);
                 return;
             }
 
@@ -222,8 +266,7 @@ namespace DotNetWidgets
             }
 
             Rectangle textRect = new Rectangle(r.X + ImageColumn + TextGap, r.Y, r.Width - ImageColumn - TextGap - 4, r.Height);
-            using (StringFormat sf = TextFormat(false))
-                g.DrawString(item.Text ?? "", font, enabled ? SystemBrushes.MenuText : SystemBrushes.GrayText, textRect, sf);
+            DrawMenuText(g, item.Text, font, enabled ? SystemBrushes.MenuText : SystemBrushes.GrayText, textRect, false);
         }
 
         private static void DrawHighlight(Graphics g, Rectangle r)

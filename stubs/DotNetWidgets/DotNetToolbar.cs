@@ -91,7 +91,12 @@ namespace DotNetWidgets
         protected override void InsertItem(int index, DotNetToolbarButtonItem item)
         {
             if (item == null) throw new ArgumentNullException(nameof(item));
-            item.Toolbar?.Buttons.Remove(item);
+            if (item.Toolbar != null)
+            {
+                // A button belongs to one toolbar, once.
+                if (item.Toolbar == owner && IndexOf(item) < index) index--;
+                item.Toolbar.Buttons.Remove(item);
+            }
             base.InsertItem(index, item);
             item.Toolbar = owner;
             owner.ButtonsChanged();

@@ -7,6 +7,8 @@ Public Class FileFunk
     ''' </summary>
     Public Shared Function ShellSomething(ByVal StrPathToSomething As String) As Boolean
         Dim psi As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo(StrPathToSomething)
+        ' Mono does not hand a document or an address to the desktop itself, so xdg-open is asked.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then psi = New System.Diagnostics.ProcessStartInfo("xdg-open", """" & StrPathToSomething & """")
         Try
             psi.UseShellExecute = True
             System.Diagnostics.Process.Start(psi)

@@ -251,7 +251,7 @@ Namespace EvdaLia
                 EmailLink = EmailLink & "body=" & Body
             End If
             Try
-                System.Diagnostics.Process.Start(EmailLink)
+                If Not FileFunk.ShellSomething(EmailLink) Then SendEmail = False
             Catch
                 SendEmail = False
             End Try
