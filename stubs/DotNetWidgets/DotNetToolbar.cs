@@ -298,6 +298,8 @@ namespace DotNetWidgets
                         using (Pen border = new Pen(SystemColors.Highlight))
                             g.DrawRectangle(border, r.X, r.Y, r.Width - 1, r.Height - 1);
                 }
+                else
+                    ControlPaint.DrawBorder3D(g, r, Border3DStyle.RaisedInner);
 
                 if (imageList != null && b.ImageIndex >= 0 && b.ImageIndex < imageList.Images.Count)
                 {
