@@ -1338,6 +1338,12 @@ namespace DockingSuite
 				{
 					throw new ArgumentException("Only DockControl instances can be added to this control.");
 				}
+				// Under Mono a tab that already has a window shows nothing when it moves into a new
+				// panel that has none yet, so the panel gets its window first.
+				if (value.IsHandleCreated && !owner.IsHandleCreated)
+				{
+					owner.CreateHandle();
+				}
 				base.Add(value);
 
 				// If we have no selected tab, select the tab that was just added.
