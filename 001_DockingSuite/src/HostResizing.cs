@@ -17,8 +17,7 @@ namespace DockingSuite
 		private Point current;
 
 		// The edge bar currently drawn on the screen.
-		private bool barShown = false;
-		private Rectangle lastBar = Rectangle.Empty;
+		private ReversibleBar screenBar = new ReversibleBar();
 
 		/// <summary>
 		/// Start moving the inner edge of a host.
@@ -61,7 +60,7 @@ namespace DockingSuite
 					bar = new Rectangle(bounds.Right - size, bounds.Top, EDGESIZE, bounds.Height);
 					break;
 			}
-			ShowBar(bar);
+			screenBar.Show(bar);
 		}
 
 		/// <summary>
@@ -69,7 +68,7 @@ namespace DockingSuite
 		/// </summary>
 		public void Commit()
 		{
-			EraseBar();
+			screenBar.Erase();
 			if (host == null)
 				return;
 
@@ -109,37 +108,6 @@ namespace DockingSuite
 			if (size < DockHost.DOCKTOLERANCE)
 				size = DockHost.DOCKTOLERANCE;
 			return size;
-		}
-
-		private void ShowBar(Rectangle bar)
-		{
-			if (barShown && bar == lastBar)
-				return;
-			EraseBar();
-			lastBar = bar;
-			DrawBar(lastBar);
-			barShown = true;
-		}
-
-		private void EraseBar()
-		{
-			if (barShown)
-			{
-				DrawBar(lastBar);
-				barShown = false;
-			}
-		}
-
-		private static void DrawBar(Rectangle bar)
-		{
-			try
-			{
-				ControlPaint.FillReversibleRectangle(bar, Color.Black);
-			}
-			catch (NotImplementedException)
-			{
-				// Some platforms cannot draw on the screen; resizing works without the bar.
-			}
 		}
 	}
 }

@@ -22,9 +22,8 @@ namespace DockingSuite
 		private Point start;
 		private Point current;
 
-		// The split bar currently drawn on the screen.
-		private bool barShown = false;
-		private Rectangle lastBar = Rectangle.Empty;
+		// The bar drawn on the screen while resizing.
+		private ReversibleBar screenBar = new ReversibleBar();
 
 		/// <summary>
 		/// Start moving the split after a panel.
@@ -64,7 +63,7 @@ namespace DockingSuite
 					bar = new Rectangle(panel.Right, panel.Top, SPLITSIZE, panel.Height);
 				bar.Offset(delta, 0);
 			}
-			ShowBar(host.RectangleToScreen(bar));
+			screenBar.Show(host.RectangleToScreen(bar));
 		}
 
 		/// <summary>
@@ -72,7 +71,7 @@ namespace DockingSuite
 		/// </summary>
 		public void Commit()
 		{
-			EraseBar();
+			screenBar.Erase();
 			if (panel == null || host == null)
 				return;
 
@@ -152,37 +151,6 @@ namespace DockingSuite
 			if (delta > highest)
 				delta = highest;
 			return delta;
-		}
-
-		private void ShowBar(Rectangle bar)
-		{
-			if (barShown && bar == lastBar)
-				return;
-			EraseBar();
-			lastBar = bar;
-			DrawBar(lastBar);
-			barShown = true;
-		}
-
-		private void EraseBar()
-		{
-			if (barShown)
-			{
-				DrawBar(lastBar);
-				barShown = false;
-			}
-		}
-
-		private static void DrawBar(Rectangle bar)
-		{
-			try
-			{
-				ControlPaint.FillReversibleRectangle(bar, Color.Black);
-			}
-			catch (NotImplementedException)
-			{
-				// Some platforms cannot draw on the screen; resizing works without the bar.
-			}
 		}
 	}
 }

@@ -97,4 +97,51 @@ namespace DockingSuite
 			}
 		}
 	}
+
+	/// <summary>
+	/// A bar drawn on the screen by inverting it, so drawing it again erases it: the new place of
+	/// a split or a host's edge while it is dragged.
+	/// </summary>
+	internal class ReversibleBar
+	{
+		private bool shown = false;
+		private Rectangle bounds = Rectangle.Empty;
+
+		/// <summary>
+		/// Moves the bar to the given screen rectangle.
+		/// </summary>
+		internal void Show(Rectangle bar)
+		{
+			if (shown && bar == bounds)
+				return;
+			Erase();
+			bounds = bar;
+			Draw(bounds);
+			shown = true;
+		}
+
+		/// <summary>
+		/// Takes the bar off the screen.
+		/// </summary>
+		internal void Erase()
+		{
+			if (shown)
+			{
+				Draw(bounds);
+				shown = false;
+			}
+		}
+
+		private static void Draw(Rectangle bar)
+		{
+			try
+			{
+				ControlPaint.FillReversibleRectangle(bar, Color.Black);
+			}
+			catch (NotImplementedException)
+			{
+				// Some platforms cannot draw on the screen; resizing works without the bar.
+			}
+		}
+	}
 }

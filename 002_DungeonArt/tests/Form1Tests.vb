@@ -81,9 +81,10 @@ Public Class Form1Tests
     End Class
 
     ''' <summary>
-    ''' A tile sheet in the program's tiles folder: white, with a red corner and a magenta block.
+    ''' Writes a tile sheet into the program's tiles folder, white with a red corner and a magenta
+    ''' block, and chooses it in the Library.
     ''' </summary>
-    Private Shared Function WriteSheet(ByVal name As String) As String
+    Private Shared Function ChooseSheet(ByVal f As Form1, ByVal name As String) As String
         Dim path As String = Application.StartupPath & "/tiles/" & name & ".bmp"
         Dim sheet As New Bitmap(60, 40)
         Dim g As Graphics = Graphics.FromImage(sheet)
@@ -92,6 +93,9 @@ Public Class Form1Tests
         g.FillRectangle(New SolidBrush(Color.Magenta), 10, 0, 5, 5)
         g.Dispose()
         sheet.Save(path, Imaging.ImageFormat.Bmp)
+        f.MenuItem17.PerformClick()
+        f.Lst_Lib.SelectedItem = name
+        Application.DoEvents()
         Return path
     End Function
 
@@ -249,13 +253,10 @@ Public Class Form1Tests
     <Fact>
     Public Sub LibraryListsTheSheetsAndShowsTheChosenOne()
         Dim f As Form1 = Start()
-        Dim sheet As String = WriteSheet("librarytest")
+        Dim sheet As String = ChooseSheet(f, "librarytest")
         Try
             Assert.Contains("m1", f.Lst_Lib.Items.Cast(Of String)())
             Assert.Contains("m2", f.Lst_Lib.Items.Cast(Of String)())
-            f.MenuItem17.PerformClick()
-            f.Lst_Lib.SelectedItem = "librarytest"
-            Application.DoEvents()
             Assert.Equal(New Size(60, 40), f.Strip.Size)
             Assert.Equal(New Size(60, 40), Field(f, "SMap").Size)
         Finally
@@ -289,11 +290,8 @@ Public Class Form1Tests
     <Fact>
     Public Sub StripMenuCopiesTheBoxToBrushAndTextureAndResets()
         Dim f As Form1 = Start()
-        Dim sheet As String = WriteSheet("striptest")
+        Dim sheet As String = ChooseSheet(f, "striptest")
         Try
-            f.MenuItem17.PerformClick()
-            f.Lst_Lib.SelectedItem = "striptest"
-            Application.DoEvents()
             f.StripCM.MenuItems(0).PerformClick()
             f.StripCM.MenuItems(1).PerformClick()
             For Each name As String In New String() {"MB", "TX"}
@@ -358,11 +356,8 @@ Public Class Form1Tests
     <Fact>
     Public Sub RotateMirrorAndFlipChangeTheBrush()
         Dim f As Form1 = Start()
-        Dim sheet As String = WriteSheet("brushtest")
+        Dim sheet As String = ChooseSheet(f, "brushtest")
         Try
-            f.MenuItem17.PerformClick()
-            f.Lst_Lib.SelectedItem = "brushtest"
-            Application.DoEvents()
             SetRedCornerBrush(f)
             f.Cmd_Mirror.PerformClick()
             Assert.Equal(Color.Red.ToArgb(), Field(f, "MB").GetPixel(17, 2).ToArgb())
