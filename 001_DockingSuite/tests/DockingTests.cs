@@ -139,15 +139,23 @@ namespace DockingSuite.Tests
             {
                 ClickCaptionButton(f.P3, f.P3.AutoHideBounds);
                 Assert.True(f.P3.AutoHide);
-                f.Right.VisiblePanel = null;
+                Assert.Same(f.P3, f.Right.VisiblePanel);
+
+                // Leaving the host, with the focus elsewhere, hides the panel.
+                f.P1.Focus();
+                Cursor.Position = f.Form.PointToScreen(new Point(400, 300));
+                Call(f.Right, "OnAutoHideTick", null, null);
                 Application.DoEvents();
+                Assert.Null(f.Right.VisiblePanel);
                 // The host holds only an auto-hidden panel: it shrinks to its tab strip.
                 Assert.True(f.Right.Collapsed);
                 Assert.Equal(DockPanel.AUTOHIDETABSIZE, f.Right.Width);
                 Assert.False(f.P3.Visible);
 
                 // Pointing at the tab slides the panel out.
-                f.Right.VisiblePanel = f.P3;
+                Cursor.Position = f.Right.PointToScreen(Centre(f.D.TabBounds));
+                Call(f.Right, "OnAutoHideTick", null, null);
+                Assert.Same(f.P3, f.Right.VisiblePanel);
                 Assert.True(f.P3.Visible);
                 Assert.Equal(180, f.Right.Width);
 
