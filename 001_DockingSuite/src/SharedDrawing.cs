@@ -45,15 +45,16 @@ namespace DockingSuite
 
 			Color textColour = active ? colours.ActiveCaptionText : colours.InactiveCaptionText;
 			string text = panel.SelectedTab != null ? panel.SelectedTab.Text : panel.Text;
+			Rectangle close = panel.CloseBounds;
+			Rectangle pin = panel.AutoHideBounds;
 			Rectangle textBounds = caption;
 			textBounds.X += 3;
-			textBounds.Width = (docked ? panel.AutoHideBounds.Left : panel.CloseBounds.Left) - textBounds.X;
+			textBounds.Width = (docked ? pin.Left : close.Left) - textBounds.X;
 			Brush textBrush = new SolidBrush(textColour);
 			g.DrawString(text, panel.Font, textBrush, textBounds, horizontalTabStringFormat);
 			textBrush.Dispose();
 
 			Pen pen = new Pen(textColour);
-			Rectangle close = panel.CloseBounds;
 			DrawButtonFrame(g, close, panel.CloseHover, buttonPressed && panel.CloseHover);
 			int cx = close.X + close.Width / 2;
 			int cy = close.Y + close.Height / 2;
@@ -62,7 +63,6 @@ namespace DockingSuite
 
 			if (docked)
 			{
-				Rectangle pin = panel.AutoHideBounds;
 				DrawButtonFrame(g, pin, panel.AutoHideHover, buttonPressed && panel.AutoHideHover);
 				int px = pin.X + pin.Width / 2;
 				int py = pin.Y + pin.Height / 2;

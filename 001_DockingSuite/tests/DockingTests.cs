@@ -220,7 +220,7 @@ namespace DockingSuite.Tests
                 Assert.Same(torn, f.B.Parent);
                 Assert.NotSame(f.P1, torn);
                 Assert.True(torn.floatForm.Visible);
-                Assert.Equal(1, f.P1.Controls.Count);
+                Assert.Single(f.P1.Controls);
                 // The only tab of a floating panel can't be torn off.
                 Assert.Throws<InvalidOperationException>(() => f.B.Pop());
             }
@@ -309,7 +309,7 @@ namespace DockingSuite.Tests
                 Assert.False(f.P1.AutoHide);
                 Assert.Same(f.Right, f.D.Parent.Parent);
                 Assert.Equal(150, f.Left.Width);
-                Assert.Equal(0, f.Layout.FloatingPanels.Count);
+                Assert.Empty(f.Layout.FloatingPanels);
             }
         }
 
