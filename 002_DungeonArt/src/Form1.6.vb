@@ -429,7 +429,8 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        MainFont = Fd1.Font
+        ' A copy: Mono's dialog disposes the font it handed out once its choice changes again.
+        MainFont = Fd1.Font.Clone()
 
     End Sub
     ''' <summary>
