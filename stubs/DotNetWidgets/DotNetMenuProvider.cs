@@ -44,22 +44,12 @@ namespace DotNetWidgets
             set { imageList = value; }
         }
 
-        /// <summary>
-        /// The form whose menu the provider draws. When the form loads, the provider walks the
-        /// form's Menu and makes sure every draw-special item in it is owner drawn and hooked to
-        /// it once (code run between SetDrawSpecial and Load may have turned OwnerDraw off).
-        /// </summary>
+        /// <summary>The form whose menu the provider draws.</summary>
         [DefaultValue(null)]
         public Form OwnerForm
         {
             get { return ownerForm; }
-            set
-            {
-                if (ownerForm == value) return;
-                if (ownerForm != null) ownerForm.Load -= OwnerFormLoad;
-                ownerForm = value;
-                if (ownerForm != null) ownerForm.Load += OwnerFormLoad;
-            }
+            set { ownerForm = value; }
         }
 
         bool IExtenderProvider.CanExtend(object extendee)
@@ -103,28 +93,6 @@ namespace DotNetWidgets
         {
             if (item == null) throw new ArgumentNullException(nameof(item));
             imageIndexes[item] = value;
-        }
-
-        private void OwnerFormLoad(object sender, EventArgs e)
-        {
-            if (ownerForm?.Menu != null)
-                Hook(ownerForm.Menu.MenuItems);
-        }
-
-        private void Hook(Menu.MenuItemCollection items)
-        {
-            foreach (MenuItem item in items)
-            {
-                if (GetDrawSpecial(item))
-                {
-                    item.MeasureItem -= MeasureItem;
-                    item.DrawItem -= DrawItem;
-                    item.MeasureItem += MeasureItem;
-                    item.DrawItem += DrawItem;
-                    item.OwnerDraw = true;
-                }
-                Hook(item.MenuItems);
-            }
         }
 
         private static bool IsTopLevel(MenuItem item)
