@@ -636,6 +636,7 @@ namespace DockingSuite
 
 			Rectangle rectangle = Rectangle.Empty;
 			Brush brush	= null;
+			UIColours colours = SharedDrawing.ColoursOf(this);
 
 			SharedDrawing.DrawCaption(e.Graphics, this, buttonPressed, this.ContainsFocus || AreWeSelected,
 				this.Parent is DockHost);
@@ -644,15 +645,15 @@ namespace DockingSuite
 			{
 				rectangle = new Rectangle(0, this.ClientRectangle.Height - 21, this.ClientRectangle.Width, 21);
 				brush = new SolidBrush(GetTabColour());
-				if (layoutInfo.Colors.UseCustomTabStripBackColor)
-					brush = new SolidBrush(layoutInfo.Colors.TabStripBackColor);
+				if (colours.UseCustomTabStripBackColor)
+					brush = new SolidBrush(colours.TabStripBackColor);
 				else
 					brush = new SolidBrush(GetTabColour());
 				e.Graphics.FillRectangle(brush, rectangle);
 				brush.Dispose();
 		
-				Pen shadowPen	= new Pen(layoutInfo.Colors.TabShadowColor);
-				Pen highlightPen= new Pen(layoutInfo.Colors.TabHighlightColor);
+				Pen shadowPen	= new Pen(colours.TabShadowColor);
+				Pen highlightPen= new Pen(colours.TabHighlightColor);
 		
 				e.Graphics.DrawLine(shadowPen, rectangle.Left, rectangle.Top, rectangle.Right, rectangle.Top);
 		
@@ -670,7 +671,7 @@ namespace DockingSuite
 					// If it's the selected tab, join us to the captions.
 					else if (this.selectedTab == dockControl)
 					{
-						Brush tabBrush = new SolidBrush(layoutInfo.Colors.TabBackColor);
+						Brush tabBrush = new SolidBrush(colours.TabBackColor);
 						e.Graphics.FillRectangle(tabBrush, rectangle);
 						tabBrush.Dispose();
 		
@@ -696,13 +697,13 @@ namespace DockingSuite
 					}
 					else if (this.selectedTab == dockControl)
 					{
-						Brush textBrush		= new SolidBrush(layoutInfo.Colors.ActiveTabText);
+						Brush textBrush		= new SolidBrush(colours.ActiveTabText);
 						e.Graphics.DrawString(dockControl.Text, this.Font, textBrush, rectangle, tabStringFormat);
 						textBrush.Dispose();
 					}
 					else
 					{
-						Brush textBrush		= new SolidBrush(layoutInfo.Colors.InactiveTabText);
+						Brush textBrush		= new SolidBrush(colours.InactiveTabText);
 						e.Graphics.DrawString(dockControl.Text, this.Font, textBrush, rectangle, tabStringFormat);
 						textBrush.Dispose();
 					}

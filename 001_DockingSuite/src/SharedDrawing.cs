@@ -17,6 +17,12 @@ namespace DockingSuite
 		// The colours of a panel that belongs to no layout yet.
 		private static readonly UIColours defaultColours = new UIColours();
 
+		// The colours a panel is drawn with: its layout's, or the defaults while it has none.
+		internal static UIColours ColoursOf(DockPanel panel)
+		{
+			return panel.layoutInfo != null ? panel.layoutInfo.Colors : defaultColours;
+		}
+
 		private static StringFormat CreateTabStringFormat(StringFormatFlags flags)
 		{
 			StringFormat format = new StringFormat(flags);
@@ -36,7 +42,7 @@ namespace DockingSuite
 		/// <param name="docked">True when the panel sits in a DockHost.</param>
 		internal static void DrawCaption(Graphics g, DockPanel panel, bool buttonPressed, bool active, bool docked)
 		{
-			UIColours colours = panel.layoutInfo != null ? panel.layoutInfo.Colors : defaultColours;
+			UIColours colours = ColoursOf(panel);
 			Rectangle caption = new Rectangle(0, 0, panel.ClientRectangle.Width, DockPanel.CAPTIONHEIGHT);
 
 			Brush back = new SolidBrush(active ? colours.ActiveCaption : colours.InactiveCaption);

@@ -339,31 +339,16 @@ Public Class Form1Tests
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Gives the form a white 20 x 20 brush with a red top-left corner, set pixel by pixel:
-    ''' Mono's libgdiplus flips no bitmap that has been drawn on.
-    ''' </summary>
-    Private Shared Sub SetRedCornerBrush(ByVal f As Form1)
-        Dim brush As New Bitmap(20, 20)
-        For x As Integer = 0 To 19
-            For y As Integer = 0 To 19
-                brush.SetPixel(x, y, If(x < 5 And y < 5, Color.Red, Color.White))
-            Next
-        Next
-        GetType(Form1).GetField("MB", Flags).SetValue(f, brush)
-    End Sub
-
     <Fact>
     Public Sub RotateMirrorAndFlipChangeTheBrush()
         Dim f As Form1 = Start()
         Dim sheet As String = ChooseSheet(f, "brushtest")
         Try
-            SetRedCornerBrush(f)
+            f.StripCM.MenuItems(0).PerformClick()
             f.Cmd_Mirror.PerformClick()
             Assert.Equal(Color.Red.ToArgb(), Field(f, "MB").GetPixel(17, 2).ToArgb())
-            SetRedCornerBrush(f)
             f.Cmd_Flip.PerformClick()
-            Assert.Equal(Color.Red.ToArgb(), Field(f, "MB").GetPixel(2, 17).ToArgb())
+            Assert.Equal(Color.Red.ToArgb(), Field(f, "MB").GetPixel(17, 17).ToArgb())
 
             Dim handle As Rectangle = Field(f, "WidthRect")
             Drag(f.Strip, handle.X + 2, handle.Y + 2, 30, handle.Y + 2)
@@ -441,6 +426,13 @@ Public Class Form1Tests
             Assert.Equal(start, f.DockHost1.LayoutInfo.GetLayout())
             Assert.Same(f.DockHost2, f.DockControl1.Parent.Parent)
             Assert.Same(f.DockControl4.Parent, f.DockControl6.Parent)
+
+            ' Tile Strips dropped into the Brush/Texture tab strip, as a drag by its caption does.
+            f.DockHost2.Controls.Remove(f.DockPanel1)
+            f.DockPanel5.Controls.Add(f.DockControl1)
+            f.MenuItem7.PerformClick()
+            Application.DoEvents()
+            Assert.Equal(start, f.DockHost1.LayoutInfo.GetLayout())
         Finally
             f.Close()
         End Try

@@ -381,7 +381,8 @@ Namespace EvdaLia
             'Mirrors The Selected Bitmap   
             If Bitmap Is Nothing Then Exit Function
             Dim Image As System.Drawing.Image
-            Image = Bitmap
+            'A 32 bpp clone: Mono's libgdiplus ignores flips of a bitmap that was drawn on
+            Image = Bitmap.Clone(New Rectangle(0, 0, Bitmap.Width, Bitmap.Height), PixelFormat.Format32bppArgb)
             Image.RotateFlip(RotateFlipType.RotateNoneFlipX)
             Return New Bitmap(Image)
         End Function
@@ -390,7 +391,8 @@ Namespace EvdaLia
             'Flips The Selected Bitmap  
             If Bitmap Is Nothing Then Exit Function
             Dim Image As System.Drawing.Image
-            Image = Bitmap
+            'A 32 bpp clone: Mono's libgdiplus ignores flips of a bitmap that was drawn on
+            Image = Bitmap.Clone(New Rectangle(0, 0, Bitmap.Width, Bitmap.Height), PixelFormat.Format32bppArgb)
             Image.RotateFlip(RotateFlipType.RotateNoneFlipY)
             Return New Bitmap(Image)
         End Function
