@@ -5,261 +5,93 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
-using System.Text;
+using System.Drawing.Text;
 using System.Windows.Forms;
 
 namespace DotNetWidgets
 {
     /// <summary>
-    /// Extends menu items with DrawSpecial and ImageIndex. An item set to draw special is owner
-    /// drawn by this provider: an image column (with its image from <see cref="ImageList"/>, if
-    /// it has an ImageIndex), its text with the &amp; mnemonic underlined, a highlight when
-    /// selected, grey text when disabled and a line when its text is "-". Items on the menu bar
-    /// get a plain highlight and no image column.
+    /// Draws the menu items set to draw special: their text, their image from
+    /// <see cref="ImageList"/> where they have an ImageIndex, a line when their text is "-", a
+    /// highlight while selected and grey text while disabled. Items on the menu bar have no
+    /// image column.
     /// </summary>
-    [ProvideProperty("DrawSpecial", typeof(MenuItem))]
-    [ProvideProperty("ImageIndex", typeof(MenuItem))]
-    public class DotNetMenuProvider : Component, IExtenderProvider
+    public class DotNetMenuProvider : Component
     {
-        private const int ImageColumn = 24;   // width of the image column of a popup item
-        private const int ItemHeight = 22;
-        private const int SeparatorHeight = 7;
-        private const int TextGap = 6;        // between image column and text
-        private const int RightGap = 20;      // right of the text (room for a submenu arrow)
+        private const int ImageColumn = 24;
 
-        private readonly Dictionary<MenuItem, bool> drawSpecial = new Dictionary<MenuItem, bool>();
-        private readonly Dictionary<MenuItem, int> imageIndexes = new Dictionary<MenuItem, int>();
-        private ImageList imageList;
-        private Form ownerForm;
-
-        public DotNetMenuProvider()
+        private static readonly StringFormat TextFormat = new StringFormat
         {
-        }
+            HotkeyPrefix = HotkeyPrefix.Hide,
+            LineAlignment = StringAlignment.Center,
+            FormatFlags = StringFormatFlags.NoWrap
+        };
+
+        private readonly Dictionary<MenuItem, int> imageIndexes = new Dictionary<MenuItem, int>();
 
         /// <summary>The images shown by items that have an ImageIndex.</summary>
-        [DefaultValue(null)]
-        public ImageList ImageList
-        {
-            get { return imageList; }
-            set { imageList = value; }
-        }
+        public ImageList ImageList { get; set; }
 
         /// <summary>The form whose menu the provider draws.</summary>
-        [DefaultValue(null)]
-        public Form OwnerForm
-        {
-            get { return ownerForm; }
-            set { ownerForm = value; }
-        }
-
-        bool IExtenderProvider.CanExtend(object extendee)
-        {
-            return extendee is MenuItem;
-        }
-
-        [DefaultValue(false)]
-        public bool GetDrawSpecial(MenuItem item)
-        {
-            bool value;
-            return item != null && drawSpecial.TryGetValue(item, out value) && value;
-        }
+        public Form OwnerForm { get; set; }
 
         public void SetDrawSpecial(MenuItem item, bool value)
         {
-            if (item == null) throw new ArgumentNullException(nameof(item));
-            if (GetDrawSpecial(item) == value) return;
-            drawSpecial[item] = value;
+            item.MeasureItem -= MeasureItem;
+            item.DrawItem -= DrawItem;
             if (value)
             {
                 item.MeasureItem += MeasureItem;
                 item.DrawItem += DrawItem;
             }
-            else
-            {
-                item.MeasureItem -= MeasureItem;
-                item.DrawItem -= DrawItem;
-            }
             item.OwnerDraw = value;
-        }
-
-        [DefaultValue(-1)]
-        public int GetImageIndex(MenuItem item)
-        {
-            int value;
-            return item != null && imageIndexes.TryGetValue(item, out value) ? value : -1;
         }
 
         public void SetImageIndex(MenuItem item, int value)
         {
-            if (item == null) throw new ArgumentNullException(nameof(item));
             imageIndexes[item] = value;
         }
 
-        private static bool IsTopLevel(MenuItem item)
+        // Where an item's text starts.
+        private static int TextLeft(MenuItem item)
         {
-            return item.Parent is MainMenu;
-        }
-
-        private static StringFormat TextFormat(bool topLevel)
-        {
-            // The mnemonic is drawn by DrawMenuText: libgdiplus drops the HotkeyPrefix.Show
-            // underline at some font sizes (8.25 pt among them).
-            StringFormat sf = new StringFormat();
-            sf.HotkeyPrefix = System.Drawing.Text.HotkeyPrefix.None;
-            sf.LineAlignment = StringAlignment.Center;
-            sf.Alignment = topLevel ? StringAlignment.Center : StringAlignment.Near;
-            sf.FormatFlags = StringFormatFlags.NoWrap;
-            return sf;
-        }
-
-        // The text without its & prefixes ("&&" stands for "&"); mnemonic is the index in it of
-        // the character after the first single &, or -1.
-        private static string StripMnemonic(string text, out int mnemonic)
-        {
-            mnemonic = -1;
-            StringBuilder sb = new StringBuilder(text.Length);
-            for (int i = 0; i < text.Length; i++)
-            {
-                if (text[i] == '&' && i + 1 < text.Length)
-                {
-                    i++;
-                    if (text[i] != '&' && mnemonic < 0)
-                        mnemonic = sb.Length;
-                }
-                sb.Append(text[i]);
-            }
-            return sb.ToString();
-        }
-
-        // Draws a menu item's text with its mnemonic character underlined.
-        private static void DrawMenuText(Graphics g, string text, Font font, Brush brush, Rectangle r, bool topLevel)
-        {
-            int mnemonic;
-            string plain = StripMnemonic(text ?? "", out mnemonic);
-            using (StringFormat sf = TextFormat(topLevel))
-            {
-                g.DrawString(plain, font, brush, r, sf);
-                if (mnemonic < 0 || char.IsWhiteSpace(plain[mnemonic])) return;
-                sf.SetMeasurableCharacterRanges(new[] { new CharacterRange(mnemonic, 1) });
-                Region[] regions = g.MeasureCharacterRanges(plain, font, r, sf);
-                RectangleF c = regions[0].GetBounds(g);
-                foreach (Region region in regions) region.Dispose();
-                FontFamily family = font.FontFamily;
-                float ascent = font.GetHeight(g) * family.GetCellAscent(font.Style) / family.GetLineSpacing(font.Style);
-                int y = (int)Math.Round(c.Top + ascent) + 2;
-                using (Pen pen = new Pen(brush))
-                    g.DrawLine(pen, (int)Math.Round(c.Left), y, (int)Math.Round(c.Right) - 1, y);
-            }
-        }
-
-        private static bool IsSeparator(MenuItem item)
-        {
-            return item.Text == "-";
+            return item.Parent is MainMenu ? 4 : ImageColumn + 6;
         }
 
         private void MeasureItem(object sender, MeasureItemEventArgs e)
         {
             MenuItem item = (MenuItem)sender;
-            Font font = SystemInformation.MenuFont;
-            if (IsTopLevel(item))
+            if (item.Text == "-")
             {
-                using (StringFormat sf = TextFormat(true))
-                {
-                    int mnemonic;
-                    SizeF s = e.Graphics.MeasureString(StripMnemonic(item.Text ?? "", out mnemonic), font, PointF.Empty, sf);
-                    e.ItemWidth = (int)Math.Ceiling(s.Width) + 8;
-                    e.ItemHeight = Math.Max(SystemInformation.MenuHeight, (int)Math.Ceiling(s.Height) + 4);
-                }
+                e.ItemHeight = 7;
                 return;
             }
-            if (IsSeparator(item))
-            {
-                e.ItemWidth = ImageColumn;
-                e.ItemHeight = SeparatorHeight;
-                return;
-            }
-            using (StringFormat sf = TextFormat(false))
-            {
-                int mnemonic;
-                SizeF s = e.Graphics.MeasureString(StripMnemonic(item.Text ?? "", out mnemonic), font, PointF.Empty, sf);
-                e.ItemWidth = ImageColumn + TextGap + (int)Math.Ceiling(s.Width) + RightGap;
-                e.ItemHeight = Math.Max(ItemHeight, (int)Math.Ceiling(s.Height) + 6);
-            }
+            SizeF s = e.Graphics.MeasureString(item.Text, SystemInformation.MenuFont, PointF.Empty, TextFormat);
+            e.ItemWidth = 2 * TextLeft(item) + (int)Math.Ceiling(s.Width);
+            e.ItemHeight = Math.Max(SystemInformation.MenuHeight, (int)Math.Ceiling(s.Height) + 6);
         }
 
         private void DrawItem(object sender, DrawItemEventArgs e)
         {
             MenuItem item = (MenuItem)sender;
-            Graphics g = e.Graphics;
             Rectangle r = e.Bounds;
-            Font font = SystemInformation.MenuFont;
-            bool enabled = item.Enabled && (e.State & (DrawItemState.Disabled | DrawItemState.Grayed)) == 0;
-            bool selected = (e.State & (DrawItemState.Selected | DrawItemState.HotLight)) != 0;
-
-            if (IsTopLevel(item))
+            e.Graphics.FillRectangle(SystemBrushes.Menu, r);
+            if (item.Text == "-")
             {
-                g.FillRectangle(SystemBrushes.Menu, r);
-                if (selected && enabled)
-                    DrawHighlight(g, r);
-                DrawMenuText(g, item.Text, font, enabled ? SystemBrushes.MenuText : SystemBrushes.GrayText, r, true);
+                e.Graphics.DrawLine(SystemPens.ControlDark, r.X + TextLeft(item), r.Y + r.Height / 2, r.Right, r.Y + r.Height / 2);
                 return;
             }
-
-            // Popup item: image column on the left, then the text.
-            g.FillRectangle(SystemBrushes.Menu, r);
-            Rectangle column = new Rectangle(r.X, r.Y, ImageColumn, r.Height);
-            g.FillRectangle(SystemBrushes.Control, column);
-
-            if (IsSeparator(item))
-            {
-                int y = r.Y + r.Height / 2;
-                g.DrawLine(SystemPens.ControlDark, r.X + ImageColumn + TextGap, y, r.Right - 1, y);
-                g.DrawLine(SystemPens.ControlLightLight, r.X + ImageColumn + TextGap, y + 1, r.Right - 1, y + 1);
-                return;
-            }
-
-            if (selected && enabled)
-                DrawHighlight(g, r);
-
-            int index = GetImageIndex(item);
-            if (imageList != null && index >= 0 && index < imageList.Images.Count)
-            {
-                Size s = imageList.ImageSize;
-                int x = r.X + (ImageColumn - s.Width) / 2;
-                int y = r.Y + (r.Height - s.Height) / 2;
-                if (enabled)
-                    imageList.Draw(g, x, y, index);
-                else
-                    ControlPaint.DrawImageDisabled(g, imageList.Images[index], x, y, SystemColors.Menu);
-            }
-
-            Rectangle textRect = new Rectangle(r.X + ImageColumn + TextGap, r.Y, r.Width - ImageColumn - TextGap - 4, r.Height);
-            DrawMenuText(g, item.Text, font, enabled ? SystemBrushes.MenuText : SystemBrushes.GrayText, textRect, false);
-        }
-
-        private static void DrawHighlight(Graphics g, Rectangle r)
-        {
-            Rectangle h = new Rectangle(r.X + 1, r.Y + 1, r.Width - 3, r.Height - 3);
-            using (Brush fill = new SolidBrush(Color.FromArgb(60, SystemColors.Highlight)))
-                g.FillRectangle(fill, h);
-            using (Pen border = new Pen(SystemColors.Highlight))
-                g.DrawRectangle(border, h);
-        }
-
-        protected override void Dispose(bool disposing)
-        {
-            if (disposing)
-            {
-                foreach (KeyValuePair<MenuItem, bool> pair in drawSpecial)
-                {
-                    pair.Key.MeasureItem -= MeasureItem;
-                    pair.Key.DrawItem -= DrawItem;
-                }
-                drawSpecial.Clear();
-                imageIndexes.Clear();
-                OwnerForm = null;
-            }
-            base.Dispose(disposing);
+            if (item.Enabled && (e.State & (DrawItemState.Selected | DrawItemState.HotLight)) != 0)
+                using (Brush highlight = new SolidBrush(Color.FromArgb(60, SystemColors.Highlight)))
+                    e.Graphics.FillRectangle(highlight, r);
+            int index;
+            if (ImageList != null && imageIndexes.TryGetValue(item, out index) && index >= 0 && index < ImageList.Images.Count)
+                ImageList.Draw(e.Graphics, r.X + (ImageColumn - ImageList.ImageSize.Width) / 2,
+                    r.Y + (r.Height - ImageList.ImageSize.Height) / 2, index);
+            r.X += TextLeft(item);
+            r.Width -= TextLeft(item);
+            e.Graphics.DrawString(item.Text, SystemInformation.MenuFont,
+                item.Enabled ? SystemBrushes.MenuText : SystemBrushes.GrayText, r, TextFormat);
         }
     }
 }
