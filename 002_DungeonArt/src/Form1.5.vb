@@ -75,6 +75,7 @@ Partial Public Class Form1
         Dim Graphic As Graphics
         Graphic = Graphics.FromImage(Umap)
         Graphic.Clear(Color.Transparent)
+        Graphic.Dispose()
         Graphic = Graphics.FromImage(BG)
         Graphic.Clear(Color.White)
         canvas.BackgroundImage = BG
@@ -109,12 +110,12 @@ Partial Public Class Form1
         Graphic = Graphics.FromImage(StripUmap)
         ' The overlay is cleared first so the previous box position does not stay visible.
         Graphic.Clear(Color.Transparent)
-        Graphic.DrawRectangle(New Pen(Color.Red), MainRect)
-        Graphic.DrawRectangle(New Pen(Color.Red), MoveRect)
-        Graphic.FillRectangle((New SolidBrush(Color.White)), WidthRect)
-        Graphic.DrawRectangle(New Pen(Color.Red), WidthRect)
-        Graphic.FillRectangle((New SolidBrush(Color.White)), HeightRect)
-        Graphic.DrawRectangle(New Pen(Color.Red), HeightRect)
+        Graphic.DrawRectangle(Pens.Red, MainRect)
+        Graphic.DrawRectangle(Pens.Red, MoveRect)
+        Graphic.FillRectangle(Brushes.White, WidthRect)
+        Graphic.DrawRectangle(Pens.Red, WidthRect)
+        Graphic.FillRectangle(Brushes.White, HeightRect)
+        Graphic.DrawRectangle(Pens.Red, HeightRect)
         Strip.Image = StripUmap
         Graphic.Dispose()
     End Sub
@@ -152,7 +153,7 @@ Partial Public Class Form1
             Graphic.Dispose()
         Catch
             Beep()
-            Graphic.Dispose()
+            If Graphic IsNot Nothing Then Graphic.Dispose()
         End Try
 
     End Sub
@@ -169,7 +170,7 @@ Partial Public Class Form1
             Graphic.Dispose()
         Catch
             Beep()
-            Graphic.Dispose()
+            If Graphic IsNot Nothing Then Graphic.Dispose()
         End Try
     End Sub
 

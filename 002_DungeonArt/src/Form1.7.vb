@@ -55,7 +55,9 @@ Partial Public Class Form1
 
                 Try
 
-                    BG = New Bitmap(EvdaLia.DAFunk.OpenFreeImage(Of1.FileName))
+                    Dim Opened As Bitmap = EvdaLia.DAFunk.OpenFreeImage(Of1.FileName)
+                    BG = New Bitmap(Opened)
+                    Opened.Dispose()
                     canvas.Width = BG.Width
                     canvas.Height = BG.Height
                     ' The overlay bitmap is kept separate from the background and matches its

@@ -320,6 +320,9 @@ Public Class Form1Tests
             f.Ch_DrawFilled.Checked = True
             Drag(f.canvas, 10, 10, 60, 60)
             Assert.Equal(Color.Blue.ToArgb(), Field(f, "BG").GetPixel(35, 35).ToArgb())
+            ' Dragged from the bottom right up to the top left.
+            Drag(f.canvas, 200, 200, 150, 150)
+            Assert.Equal(Color.Blue.ToArgb(), Field(f, "BG").GetPixel(175, 175).ToArgb())
 
             ClickToolbar(f, 6)
             Assert.False(f.D2.Pushed)
@@ -496,7 +499,7 @@ Public Class Form1Tests
         Try
             ClearOpened()
             f.MenuItem15.PerformClick()
-            Assert.StartsWith("mailto:support@mapmaker.example?subject=DungeonArt-Error&body=Please, tell me what you where doing", Opened(1)(0))
+            Assert.Equal("mailto:support@mapmaker.example?subject=DungeonArt-Error&body=Please%2C%20tell%20me%20what%20you%20where%20doing%20and%20what%20happened%3A%0D%0A", Opened(1)(0))
         Finally
             f.Close()
         End Try

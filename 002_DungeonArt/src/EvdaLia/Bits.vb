@@ -20,8 +20,8 @@ Public Class Bits
     ''' </summary>
     Private m_Rect As Rectangle = New Rectangle(0, 0, 0, 0)
     ''' <summary>
-    ''' Holds the Graphics from the latest shape call; the line, freehand and text methods declare a
-    ''' local G and leave this field alone.
+    ''' Holds the Graphics of the shape call in progress, which disposes it before returning; the
+    ''' line, freehand and text methods declare a local G and leave this field alone.
     ''' </summary>
     Dim G As Graphics
 
@@ -56,6 +56,8 @@ Public Class Bits
             ' Draw the circle
             G.DrawEllipse(P, m_Rect)
 
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -91,6 +93,8 @@ Public Class Bits
             ' Draw the circle
             G.DrawEllipse(P, m_Rect)
 
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -118,6 +122,8 @@ Public Class Bits
             ' Fill the circle
             G.FillEllipse(SB, m_Rect)
 
+            SB.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -145,6 +151,8 @@ Public Class Bits
             ' Fill the circle
             G.FillEllipse(SB, m_Rect)
 
+            SB.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -170,14 +178,16 @@ Public Class Bits
             G = Graphics.FromImage(Bitmap)
 
             ' Define the width and height boundaries
-            m_Rect.X = m_SX
-            m_Rect.Y = m_SY
-            m_Rect.Width = m_EX - m_Rect.X
-            m_Rect.Height = m_EY - m_Rect.Y
+            m_Rect.X = Math.Min(m_SX, m_EX)
+            m_Rect.Y = Math.Min(m_SY, m_EY)
+            m_Rect.Width = Math.Max(m_SX, m_EX) - m_Rect.X
+            m_Rect.Height = Math.Max(m_SY, m_EY) - m_Rect.Y
 
             ' Draw Rectangle
             G.DrawRectangle(P, m_Rect)
 
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -195,14 +205,16 @@ Public Class Bits
             G = Graphics.FromImage(Bitmap)
 
             ' Define the width and height boundaries
-            m_Rect.X = GridX(m_SX, GridWidth)
-            m_Rect.Y = GridY(m_SY, GridHeight)
-            m_Rect.Width = GridX(m_EX - m_Rect.X, GridWidth)
-            m_Rect.Height = GridY(m_EY - m_Rect.Y, GridHeight)
+            m_Rect.X = GridX(Math.Min(m_SX, m_EX), GridWidth)
+            m_Rect.Y = GridY(Math.Min(m_SY, m_EY), GridHeight)
+            m_Rect.Width = GridX(Math.Max(m_SX, m_EX) - m_Rect.X, GridWidth)
+            m_Rect.Height = GridY(Math.Max(m_SY, m_EY) - m_Rect.Y, GridHeight)
 
             ' Draw Rectangle
             G.DrawRectangle(P, m_Rect)
 
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -236,6 +248,9 @@ Public Class Bits
             ' Draw the circle
             G.DrawEllipse(P, m_Rect)
 
+            B.Dispose()
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -265,6 +280,9 @@ Public Class Bits
             ' Draw the circle
             G.DrawEllipse(P, m_Rect)
 
+            B.Dispose()
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -283,14 +301,17 @@ Public Class Bits
             G = Graphics.FromImage(Bitmap)
 
             ' Define the width and height boundaries
-            m_Rect.X = m_SX
-            m_Rect.Y = m_SY
-            m_Rect.Width = m_EX - m_Rect.X
-            m_Rect.Height = m_EY - m_Rect.Y
+            m_Rect.X = Math.Min(m_SX, m_EX)
+            m_Rect.Y = Math.Min(m_SY, m_EY)
+            m_Rect.Width = Math.Max(m_SX, m_EX) - m_Rect.X
+            m_Rect.Height = Math.Max(m_SY, m_EY) - m_Rect.Y
 
             ' Draw Rectangle
             G.DrawRectangle(P, m_Rect)
 
+            B.Dispose()
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -309,14 +330,17 @@ Public Class Bits
             G = Graphics.FromImage(Bitmap)
 
             ' Define the width and height boundaries
-            m_Rect.X = GridX(m_SX, GridWidth)
-            m_Rect.Y = GridY(m_SY, GridHeight)
-            m_Rect.Width = GridX(m_EX - m_Rect.X, GridWidth)
-            m_Rect.Height = GridY(m_EY - m_Rect.Y, GridHeight)
+            m_Rect.X = GridX(Math.Min(m_SX, m_EX), GridWidth)
+            m_Rect.Y = GridY(Math.Min(m_SY, m_EY), GridHeight)
+            m_Rect.Width = GridX(Math.Max(m_SX, m_EX) - m_Rect.X, GridWidth)
+            m_Rect.Height = GridY(Math.Max(m_SY, m_EY) - m_Rect.Y, GridHeight)
 
             ' Draw Rectangle
             G.DrawRectangle(P, m_Rect)
 
+            B.Dispose()
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -333,14 +357,16 @@ Public Class Bits
             G = Graphics.FromImage(Bitmap)
 
             ' Define the width and height boundaries
-            m_Rect.X = m_SX
-            m_Rect.Y = m_SY
-            m_Rect.Width = m_EX - m_Rect.X
-            m_Rect.Height = m_EY - m_Rect.Y
+            m_Rect.X = Math.Min(m_SX, m_EX)
+            m_Rect.Y = Math.Min(m_SY, m_EY)
+            m_Rect.Width = Math.Max(m_SX, m_EX) - m_Rect.X
+            m_Rect.Height = Math.Max(m_SY, m_EY) - m_Rect.Y
 
             ' Fill the rectangle
             G.FillRectangle(S, m_Rect)
 
+            S.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -357,14 +383,16 @@ Public Class Bits
             G = Graphics.FromImage(Bitmap)
 
             ' Define the width and height boundaries
-            m_Rect.X = GridX(m_SX, GridWidth)
-            m_Rect.Y = GridY(m_SY, GridHeight)
-            m_Rect.Width = GridX(m_EX - m_Rect.X, GridWidth)
-            m_Rect.Height = GridY(m_EY - m_Rect.Y, GridHeight)
+            m_Rect.X = GridX(Math.Min(m_SX, m_EX), GridWidth)
+            m_Rect.Y = GridY(Math.Min(m_SY, m_EY), GridHeight)
+            m_Rect.Width = GridX(Math.Max(m_SX, m_EX) - m_Rect.X, GridWidth)
+            m_Rect.Height = GridY(Math.Max(m_SY, m_EY) - m_Rect.Y, GridHeight)
 
             ' Fill the rectangle
             G.FillRectangle(S, m_Rect)
 
+            S.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -392,6 +420,8 @@ Public Class Bits
             ' Fill the circle
             G.FillEllipse(BF, m_Rect)
 
+            BF.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -419,6 +449,8 @@ Public Class Bits
             ' Fill the circle
             G.FillEllipse(BF, m_Rect)
 
+            BF.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -435,14 +467,16 @@ Public Class Bits
             G = Graphics.FromImage(Bitmap)
 
             ' Define the width and height boundaries
-            m_Rect.X = m_SX
-            m_Rect.Y = m_SY
-            m_Rect.Width = m_EX - m_Rect.X
-            m_Rect.Height = m_EY - m_Rect.Y
+            m_Rect.X = Math.Min(m_SX, m_EX)
+            m_Rect.Y = Math.Min(m_SY, m_EY)
+            m_Rect.Width = Math.Max(m_SX, m_EX) - m_Rect.X
+            m_Rect.Height = Math.Max(m_SY, m_EY) - m_Rect.Y
 
             ' Fill rectangle
             G.FillRectangle(BF, m_Rect)
 
+            BF.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -459,14 +493,16 @@ Public Class Bits
             G = Graphics.FromImage(Bitmap)
 
             ' Define the width and height boundaries
-            m_Rect.X = GridX(m_SX, GridWidth)
-            m_Rect.Y = GridY(m_SY, GridHeight)
-            m_Rect.Width = GridX(m_EX - m_Rect.X, GridWidth)
-            m_Rect.Height = GridY(m_EY - m_Rect.Y, GridHeight)
+            m_Rect.X = GridX(Math.Min(m_SX, m_EX), GridWidth)
+            m_Rect.Y = GridY(Math.Min(m_SY, m_EY), GridHeight)
+            m_Rect.Width = GridX(Math.Max(m_SX, m_EX) - m_Rect.X, GridWidth)
+            m_Rect.Height = GridY(Math.Max(m_SY, m_EY) - m_Rect.Y, GridHeight)
 
             ' Fill rectangle
             G.FillRectangle(BF, m_Rect)
 
+            BF.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -494,6 +530,8 @@ Public Class Bits
             'Draw the line
             G.DrawLine(P, m_SX, m_SY, m_EX, m_EY)
 
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -521,6 +559,8 @@ Public Class Bits
             'Draw the line
             G.DrawLine(P, GridX(m_SX, GridWidth), GridY(m_SY, GridHeight), GridX(m_EX, GridWidth), GridY(m_EY, GridHeight))
 
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -545,6 +585,9 @@ Public Class Bits
             'Draw the line
             G.DrawLine(P, m_SX, m_SY, m_EX, m_EY)
 
+            B.Dispose()
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -569,6 +612,9 @@ Public Class Bits
             'Draw the line
             G.DrawLine(P, GridX(m_SX, GridWidth), GridY(m_SY, GridHeight), GridX(m_EX, GridWidth), GridY(m_EY, GridHeight))
 
+            B.Dispose()
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -596,10 +642,10 @@ Public Class Bits
             G = Graphics.FromImage(Bitmap)
 
             ' Define the width and height boundaries
-            m_Rect.X = m_SX
-            m_Rect.Y = m_SY
-            m_Rect.Width = m_EX - m_Rect.X
-            m_Rect.Height = m_EY - m_Rect.Y
+            m_Rect.X = Math.Min(m_SX, m_EX)
+            m_Rect.Y = Math.Min(m_SY, m_EY)
+            m_Rect.Width = Math.Max(m_SX, m_EX) - m_Rect.X
+            m_Rect.Height = Math.Max(m_SY, m_EY) - m_Rect.Y
 
             ' Fill rectangle with fill texture
             ' Draw rectangle with stroke texture
@@ -608,6 +654,10 @@ Public Class Bits
             ' the fill cover the inner half of the stroke.
             G.DrawRectangle(P, m_Rect)
 
+            BF.Dispose()
+            B.Dispose()
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -627,16 +677,20 @@ Public Class Bits
             G = Graphics.FromImage(Bitmap)
 
             ' Define the width and height boundaries
-            m_Rect.X = GridX(m_SX, GridWidth)
-            m_Rect.Y = GridY(m_SY, GridHeight)
-            m_Rect.Width = GridX(m_EX - m_Rect.X, GridWidth)
-            m_Rect.Height = GridY(m_EY - m_Rect.Y, GridHeight)
+            m_Rect.X = GridX(Math.Min(m_SX, m_EX), GridWidth)
+            m_Rect.Y = GridY(Math.Min(m_SY, m_EY), GridHeight)
+            m_Rect.Width = GridX(Math.Max(m_SX, m_EX) - m_Rect.X, GridWidth)
+            m_Rect.Height = GridY(Math.Max(m_SY, m_EY) - m_Rect.Y, GridHeight)
 
             ' Fill rectangle with fill texture
             ' Draw rectangle with stroke texture
             G.FillRectangle(BF, m_Rect)
             G.DrawRectangle(P, m_Rect)
 
+            BF.Dispose()
+            B.Dispose()
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -673,6 +727,10 @@ Public Class Bits
             ' Drawn after the fill so the stroke is not covered by it.
             G.DrawEllipse(P, m_Rect)
 
+            BF.Dispose()
+            B.Dispose()
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -705,6 +763,10 @@ Public Class Bits
             G.FillEllipse(BF, m_Rect)
             G.DrawEllipse(P, m_Rect)
 
+            BF.Dispose()
+            B.Dispose()
+            P.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -736,6 +798,7 @@ Public Class Bits
             ' Draw the image
             G.DrawImage(DrawMap, XX, YY, DrawMap.Width, DrawMap.Height)
 
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -759,6 +822,7 @@ Public Class Bits
             ' Draw the image
             G.DrawImage(DrawMap, XX, YY, DrawMap.Width, DrawMap.Height)
 
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -796,6 +860,8 @@ Public Class Bits
             G.FillEllipse(b, New Rectangle(m_EX, m_EY, StrokeWidth, StrokeWidth))
 
 
+            b.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -823,6 +889,8 @@ Public Class Bits
             G.FillEllipse(B, New Rectangle(m_EX, m_EY, StrokeWidth, StrokeWidth))
 
 
+            B.Dispose()
+            G.Dispose()
             Return Bitmap
 
         End If
@@ -842,7 +910,8 @@ Public Class Bits
         If Not Bitmap Is Nothing And Not TexMap Is Nothing Then
 
             ' If Font is empty
-            If FntFont Is Nothing Then
+            Dim OwnFont As Boolean = FntFont Is Nothing
+            If OwnFont Then
                 FntFont = New Font("Tahoma", 10, FontStyle.Regular, GraphicsUnit.Point)
             End If
 
@@ -853,8 +922,12 @@ Public Class Bits
             G.SmoothingMode = SmoothingMode.HighQuality
 
             ' Add Text
-            G.DrawString(StrText, FntFont, New TextureBrush(TexMap), m_EX, m_EY)
+            Dim B As TextureBrush = New TextureBrush(TexMap)
+            G.DrawString(StrText, FntFont, B, m_EX, m_EY)
 
+            B.Dispose()
+            G.Dispose()
+            If OwnFont Then FntFont.Dispose()
             Return Bitmap
 
         End If
@@ -869,7 +942,8 @@ Public Class Bits
         If Not Bitmap Is Nothing Then
 
             ' If Font is empty
-            If FntFont Is Nothing Then
+            Dim OwnFont As Boolean = FntFont Is Nothing
+            If OwnFont Then
                 FntFont = New Font("Tahoma", 10, FontStyle.Regular, GraphicsUnit.Point)
             End If
 
@@ -880,8 +954,12 @@ Public Class Bits
             G.SmoothingMode = SmoothingMode.HighQuality
 
             ' Add Text
-            G.DrawString(StrText, FntFont, New SolidBrush(Color), m_EX, m_EY)
+            Dim B As SolidBrush = New SolidBrush(Color)
+            G.DrawString(StrText, FntFont, B, m_EX, m_EY)
 
+            B.Dispose()
+            G.Dispose()
+            If OwnFont Then FntFont.Dispose()
             Return Bitmap
 
         End If

@@ -23,8 +23,8 @@ Public Class CreateManifest
         strAppFileName = FullAppExeNameAndPath.Substring(loc, FullAppExeNameAndPath.Length - loc)
 
         strLastBit = ".manifest"
-        strManifestFileName = strAppFileName & strLastBit
-        ' The name has no folder, so the check and the write both go to the current directory.
+        ' The manifest goes beside the executable, in the folder the path names.
+        strManifestFileName = FullAppExeNameAndPath.Substring(0, loc) & strAppFileName & strLastBit
         If System.IO.File.Exists(strManifestFileName) = False Then
             FileOpen(1, strManifestFileName, OpenMode.Binary)
             FilePut(1, "<?xml version='1.0' encoding='UTF-8' standalone='yes'?>" & Environment.NewLine)

@@ -37,9 +37,11 @@ Public Class DaImageConverter
 
             ' The last four characters are replaced, so "pic.bmp" saves as "pic.JPG". Names under
             ' four characters throw.
-            NewBitmap.Save(strFileName.Substring(0, strFileName.Length - 4) & SaveTo, ImageEncoders(ImageType), myEncoderParameters)
-
-            NewBitmap.Dispose()
+            Try
+                NewBitmap.Save(strFileName.Substring(0, strFileName.Length - 4) & SaveTo, ImageEncoders(ImageType), myEncoderParameters)
+            Finally
+                NewBitmap.Dispose()
+            End Try
 
         Catch exc As Exception
 

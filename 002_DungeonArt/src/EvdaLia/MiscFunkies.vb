@@ -169,27 +169,33 @@ Namespace EvdaLia
             ' save or update an object into a file
             Dim fs As New System.IO.FileStream(path, System.IO.FileMode.Create)
             Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-            bf.Serialize(fs, o)
-            fs.Close()
+            Try
+                bf.Serialize(fs, o)
+            Finally
+                fs.Close()
+            End Try
         End Sub
         Public Shared Function LoadBinaryData(ByVal path As String) As Object
             ' get an object from a file
             Dim fs As New System.IO.FileStream(path, System.IO.FileMode.Open)
             Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-            LoadBinaryData = bf.Deserialize(fs)
-            fs.Close()
+            Try
+                LoadBinaryData = bf.Deserialize(fs)
+            Finally
+                fs.Close()
+            End Try
         End Function
         Public Shared Function PlayWAV(ByVal fileName As String) As Boolean
             ' play a WAV file asynchronously
-            Return (PlaySound(fileName, 0, SND_ASYNC) = 0)
+            Return (PlaySound(fileName, 0, SND_ASYNC) <> 0)
         End Function
         Public Shared Function PlayWAV(ByVal fileName As String, ByVal synchronousMode As Boolean) As Boolean
             If synchronousMode Then
                 ' play the WAV file synchronously
-                Return (PlaySound(fileName, 0, 0) = 0)
+                Return (PlaySound(fileName, 0, 0) <> 0)
             Else
                 ' play the WAV file asynchronously
-                Return (PlaySound(fileName, 0, SND_ASYNC) = 0)
+                Return (PlaySound(fileName, 0, SND_ASYNC) <> 0)
             End If
         End Function
         ' Make it easier to add the name of any files created or modified
@@ -225,6 +231,7 @@ Namespace EvdaLia
                 ok = (fnt.FontFamily.Name = fontName)
                 fontName = fnt.FontFamily.Name
                 fontSize = fnt.Size
+                fnt.Dispose()
             Catch
                 ' if an exception is trapped, assume the font is not installed
                 ok = False
@@ -244,11 +251,11 @@ Namespace EvdaLia
             EmailLink = EmailAddress
             If LCase(Left$(EmailLink, 7)) <> "mailto:" Then EmailLink = "mailto:" & EmailLink
             If Subject <> "" Then
-                EmailLink = EmailLink & "?subject=" & Subject
+                EmailLink = EmailLink & "?subject=" & Uri.EscapeDataString(Subject)
             End If
             If Body <> "" Then
                 EmailLink = EmailLink & IIf(Subject = "", "?", "&")
-                EmailLink = EmailLink & "body=" & Body
+                EmailLink = EmailLink & "body=" & Uri.EscapeDataString(Body)
             End If
             Try
                 If Not FileFunk.ShellSomething(EmailLink) Then SendEmail = False
@@ -450,6 +457,7 @@ Namespace EvdaLia
 
                     Dim NewImage As Image = Image.FromFile(StrFileName)
                     Dim NewBitmap As New Bitmap(NewImage)
+                    NewImage.Dispose()
                     Return NewBitmap
 
                 Catch exception As BadImageFormatException
@@ -465,7 +473,7 @@ Namespace EvdaLia
             'This gets you the numeric parameter from the "HTML Color Number" of your favorite   
             'program that says BACKGROUND=#FFFFFF"   
             'Usage: MsgBox(GetHtmlColor(MyPictureBox.BackColor))         
-            Return Val(clr.ToArgb.ToString("x").Substring(2))
+            Return Convert.ToInt32(clr.ToArgb.ToString("x8").Substring(2), 16)
         End Function
 
         Shared Function FromHTMLColor(ByVal StrHTMLColorNumbers As String) As Color
