@@ -247,7 +247,12 @@ namespace DockingSuite
 				if(value < DOCKTOLERANCE)
 					throw new ArgumentException("Minimum value for Maximum Size is " + DOCKTOLERANCE.ToString() + ".");
 				maximumSize = value;
-				if(Width > maximumSize)
+				if(Dock == DockStyle.Top || Dock == DockStyle.Bottom)
+				{
+					if(Height > maximumSize)
+						Height = maximumSize;
+				}
+				else if(Width > maximumSize)
 					Width = maximumSize;
 			}
 		}
@@ -335,7 +340,7 @@ namespace DockingSuite
 		/// <summary>
 		/// Gets or sets the position of the hospt, which determines how it is laid out.
 		/// </summary>
-		[DefaultValue(DockStyle.None)]
+		[DefaultValue(DockStyle.Right)]
 		public override DockStyle Dock
 		{
 			get
@@ -650,6 +655,9 @@ namespace DockingSuite
 			int actualSize = 0;
 			foreach(DockPanel p in Controls)
 			{
+				// Auto-hidden panels are left out of the total, so they give no room either.
+				if(p.AutoHide)
+					continue;
 				if(Dock == DockStyle.Left || Dock == DockStyle.Right)
 				{
 					actualSize = Convert.ToInt32(((float)p.DockedHeight / (float)total) * panel.DockedHeight);

@@ -342,7 +342,7 @@ namespace DockingSuite
 					value = 0;
 				}
 				dockedWidth = value;
-				if (this.Parent != null)
+				if (this.Parent is DockHost)
 				{
 					((DockHost) this.Parent).CalculateLayout();
 				}
@@ -363,7 +363,7 @@ namespace DockingSuite
 					value = 0;
 				}
 				dockedHeight = value;
-				if (this.Parent != null)
+				if (this.Parent is DockHost)
 				{
 					((DockHost) this.Parent).CalculateLayout();
 				}
@@ -522,7 +522,7 @@ namespace DockingSuite
 			floatForm.Controls.Remove(this);
 
 			this.Dock		= DockStyle.None;
-			floatForm.Hide();
+			floatForm.Close();
 			floatForm		= null;
 
 			host.SuspendLayout();
@@ -645,6 +645,7 @@ namespace DockingSuite
 			{
 				rectangle = new Rectangle(0, this.ClientRectangle.Height - 21, this.ClientRectangle.Width, 21);
 				brush = new SolidBrush(GetTabColour());
+				brush.Dispose();
 				if (colours.UseCustomTabStripBackColor)
 					brush = new SolidBrush(colours.TabStripBackColor);
 				else
@@ -1004,8 +1005,9 @@ namespace DockingSuite
 						bounds.Width = bounds.Width / 2;
 						if (i > 0)
 						{
-							bounds.X	-= this.Controls[i - 1].Width / 2;
-							bounds.Width+= this.Controls[i - 1].Width / 2;
+							Rectangle previous = ((DockControl) this.Controls[i - 1]).TabBounds;
+							bounds.X	-= previous.Width / 2;
+							bounds.Width+= previous.Width / 2;
 						}
 					} 
 					else 
@@ -1225,7 +1227,7 @@ namespace DockingSuite
 				if (dockingManager.Target.Panel == null)
 				{
 					dockingManager.Target.Host.SuspendLayout();
-					dockingManager.Target.Host.PrepareForPanel(this);
+					dockingManager.Target.Host.PrepareForPanel(newPanel);
 					dockingManager.Target.Host.Controls.Add(newPanel);
 					dockingManager.Target.Host.Controls.SetChildIndex(newPanel, dockingManager.Target.Offset);
 					dockingManager.Target.Host.ResumeLayout();
@@ -1240,6 +1242,7 @@ namespace DockingSuite
 
 		protected override void OnParentChanged(EventArgs e)
 		{	
+			base.OnParentChanged(e);
 			if (this.Parent is DockHost)
 			{
 				DockHost host = (DockHost) this.Parent;

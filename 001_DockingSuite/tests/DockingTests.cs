@@ -166,6 +166,12 @@ namespace DockingSuite.Tests
                 Assert.Equal(180, f.Right.Width);
                 Assert.True(f.P3.Visible);
 
+                // A panel added to a host that holds only an auto-hidden panel.
+                ClickCaptionButton(f.P3, f.P3.AutoHideBounds);
+                DockPanel added = new DockPanel();
+                f.Right.Controls.AddRange(new Control[] { added });
+                Assert.Same(f.Right, added.Parent);
+
                 Assert.Throws<InvalidOperationException>(() => f.Left.VisiblePanel = f.P1);
             }
         }
@@ -209,6 +215,7 @@ namespace DockingSuite.Tests
                 Assert.Contains(f.P2, f.Layout.FloatingPanels.Cast<DockPanel>());
                 Assert.Same(f.Form, f.P2.floatForm.Owner);
                 Assert.Throws<InvalidOperationException>(() => f.P2.Pop());
+                f.P2.DockedHeight = 250;
 
                 f.P2.Push(f.Left, 0);
                 Assert.Same(f.Left, f.P2.Parent);
