@@ -56,6 +56,7 @@ Partial Public Class Form1
                 Try
 
                     Dim Opened As Bitmap = EvdaLia.DAFunk.OpenFreeImage(Of1.FileName)
+                    Dim OldBG As Bitmap = BG
                     BG = New Bitmap(Opened)
                     Opened.Dispose()
                     canvas.Width = BG.Width
@@ -71,6 +72,7 @@ Partial Public Class Form1
                     g.Clear(Color.Transparent)
 
                     canvas.BackgroundImage = BG
+                    OldBG.Dispose()
                     StatusBarPanel1.Text = Of1.FileName
                     canvas.Enabled = True
                     ' Clearing the save name stops the next Save As dialog from offering the
