@@ -7,7 +7,7 @@ using System.ComponentModel.Design;
 namespace DockingSuite
 {
     /// <summary>
-    /// The DockControl class is an abstract container class that
+    /// The DockControl class is a container class that
     /// holds the controls you want to dock.  All DockControl objects
     /// are designed to be shown only within a DockPanel object.
     /// </summary>
@@ -138,7 +138,7 @@ namespace DockingSuite
                     if (panel.SelectedTab == this)
                     {
                         panel.Invalidate(new Rectangle(0, 0, panel.ClientRectangle.Width,
-                            20));
+                            DockPanel.CAPTIONHEIGHT));
                         if (panel.floatForm != null)
                             panel.floatForm.Text = value;
                     }
@@ -249,10 +249,10 @@ namespace DockingSuite
             }
             
             // if we're undocked, show us but not tell us to go active
-            if (((DockPanel)Parent).floatForm != null)
+            if (panel.floatForm != null)
             {
-                ((DockPanel)Parent).floatForm.Show();
-                ((DockPanel)Parent).SelectedTab = this;
+                panel.floatForm.Show();
+                panel.SelectedTab = this;
                 return;
             }            
 

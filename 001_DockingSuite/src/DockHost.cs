@@ -483,7 +483,7 @@ namespace DockingSuite
 					else
 						currOffset += b.Right;
 
-					currOffset += 12;
+					currOffset += DockPanel.AUTOHIDETABGAP;
 				}
 			}
 			outControl = null;
@@ -503,12 +503,6 @@ namespace DockingSuite
 					for(int i = 0; i <= ctrl.Controls.Count - 1; i++)
 					{
 						DockControl c = (DockControl)ctrl.Controls[i];
-						b = c.TabBounds;
-						if(Dock == DockStyle.Left || Dock == DockStyle.Right)
-							b.Offset(0, currOffset);
-						else
-							b.Offset(currOffset, 0);
-
 						b = c.TabBounds;
 						if(Dock == DockStyle.Left || Dock == DockStyle.Right)
 							b.Offset(0, currOffset);
@@ -550,7 +544,7 @@ namespace DockingSuite
 					else
 						currOffset += b.Right;
 
-					currOffset += 12;
+					currOffset += DockPanel.AUTOHIDETABGAP;
 				}
 			}
 		}

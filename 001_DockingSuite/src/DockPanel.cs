@@ -17,7 +17,7 @@ namespace DockingSuite
 		private const int	MAXAUTOHIDECAPTIONSIZE	= 150;
 
 		// The gap between the close button and the autohide tab.
-		internal const int	AUTOHIDETABSIZE = 20+2;
+		internal const int	AUTOHIDETABSIZE = CAPTIONHEIGHT+2;
 		internal const int	AUTOHIDETABGAP	= 12;
 
 		// While dragging a panel external, this is the layout info that we want to restore it to.
@@ -163,7 +163,7 @@ namespace DockingSuite
 			}
 			else
 			{
-				CalculateNormalTabBounds(g);;
+				CalculateNormalTabBounds(g);
 			}
 			g.Dispose();
 		}
@@ -445,8 +445,8 @@ namespace DockingSuite
 			Rectangle returnValue = panel.ClientRectangle;
 			returnValue.X		= returnValue.Right - CAPTIONHEIGHT;
 
-			returnValue.Width	= 20 - 1;
-			returnValue.Y		= (returnValue.Y + (10 - 15 / 2))+1;
+			returnValue.Width	= CAPTIONHEIGHT - 1;
+			returnValue.Y		= (returnValue.Y + (CAPTIONHEIGHT / 2 - 15 / 2))+1;
 			returnValue.Height	= 15;
 
 			return returnValue;
@@ -644,8 +644,6 @@ namespace DockingSuite
 			if ((this.AutoHide == false && this.Controls.Count > 1) || this.DesignMode) 
 			{
 				rectangle = new Rectangle(0, this.ClientRectangle.Height - 21, this.ClientRectangle.Width, 21);
-				brush = new SolidBrush(GetTabColour());
-				brush.Dispose();
 				if (colours.UseCustomTabStripBackColor)
 					brush = new SolidBrush(colours.TabStripBackColor);
 				else
@@ -781,9 +779,7 @@ namespace DockingSuite
 			}
 			// Is the user trying to drag us around by our caption bar?
 			
-			int l = 0;
-			int t = 0;
-			Rectangle captionBounds = new Rectangle(l, t, this.ClientRectangle.Width, CAPTIONHEIGHT);
+			Rectangle captionBounds = new Rectangle(0, 0, this.ClientRectangle.Width, CAPTIONHEIGHT);
 			if (captionBounds.Contains(e.X, e.Y) && !this.AutoHide)
 			{
 				this.Focus();
@@ -816,10 +812,7 @@ namespace DockingSuite
 						dockingManager = new DockingManager(null, this, this.layoutInfo, this.floatingWidth, this.floatingHeight);
 					}
 
-					if (this.SelectedTab == tab)
-					{
-					}
-					else
+					if (this.SelectedTab != tab)
 					{
 						this.SelectedTab = tab;
 					}
@@ -1283,10 +1276,7 @@ namespace DockingSuite
 
 			if (this.DesignMode == false && this.AutoHide == false)
 			{
-				int l = 0;
-				int t = 0;
-				Rectangle captionBounds = this.ClientRectangle;
-				captionBounds = new Rectangle(l, t, captionBounds.Width, CAPTIONHEIGHT);
+				Rectangle captionBounds = new Rectangle(0, 0, this.ClientRectangle.Width, CAPTIONHEIGHT);
 				if (captionBounds.Contains(this.PointToClient(Cursor.Position)))
 				{
 					if (this.Parent is DockHost)
