@@ -17,11 +17,9 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub Canvas_Undo(ByVal Bitmap As Bitmap)
         UndoMap = New Bitmap(Bitmap)
-        UndoC.Add((UndoMap))
-        Dim n As Integer
-        n = UndoC.Count
+        UndoC.Add(UndoMap)
         ' Collection indices start at 1, so this removes the oldest snapshot.
-        If n = 3 Then UndoC.Remove(1)
+        If UndoC.Count = 3 Then UndoC.Remove(1)
 
     End Sub
 
@@ -186,20 +184,20 @@ Partial Public Class Form1
     ''' the integer Mod.
     ''' </summary>
     Private Function GridY(ByVal Y As Integer, ByVal GridSizeY As Integer) As Integer
-        Dim YGridded As Integer
-        YGridded = Y Mod GridSizeY
+        Dim YRemainder As Integer
+        YRemainder = Y Mod GridSizeY
         ' get the ynearest gridsize to the y position
-        GridY = Y - YGridded - (CInt((YGridded > GridSizeY / 2)) * GridSizeY)
+        GridY = Y - YRemainder - (CInt((YRemainder > GridSizeY / 2)) * GridSizeY)
     End Function
 
     ''' <summary>
     ''' Same snapping as GridY, applied to X.
     ''' </summary>
     Private Function GridX(ByVal X As Integer, ByVal GridSizeX As Integer) As Integer
-        Dim XGridded As Integer
-        XGridded = X Mod GridSizeX
+        Dim XRemainder As Integer
+        XRemainder = X Mod GridSizeX
         ' get the xnearest gridsize to the x position
-        GridX = X - XGridded - (CInt((XGridded > GridSizeX / 2)) * GridSizeX)
+        GridX = X - XRemainder - (CInt((XRemainder > GridSizeX / 2)) * GridSizeX)
     End Function
 
     Private Sub Strip_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Strip.MouseMove
@@ -357,7 +355,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub canvas_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles canvas.MouseDown
-        Dim Dg As Boolean = True
         Mnu_Undo.Enabled = True
         ' The undo snapshot is taken before the mode is checked, so every click records one, even
         ' in None mode or with empty text.
@@ -373,7 +370,7 @@ Partial Public Class Form1
                 ' drawmodes are determined by buttons clicked on the toolbar
             Case DMode.Paint
                 ' With grid drawing on, the stamp uses the selection size GW x GH as its grid.
-                If DrawToGrid = Dg Then
+                If DrawToGrid = True Then
                     If (e.Button = MouseButtons.Left) Then
                         Umap = Da.PaintImage(Umap, MB, GW, GH)
                         canvas.Image = Umap
@@ -417,7 +414,7 @@ Partial Public Class Form1
                     Exit Sub
                 Else
                     If (e.Button = MouseButtons.Left) Then
-                        If DrawTexture = Dg Then
+                        If DrawTexture = True Then
                             Umap = Da.TextureText(Umap, Txt_Text.Text, MainFont, TX)
                             canvas.Image = Umap
                         Else

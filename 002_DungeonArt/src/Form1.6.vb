@@ -18,7 +18,7 @@ Partial Public Class Form1
 
         Select Case DrawModes
 
-            Case Form1.DMode.None
+            Case DMode.None
                 Exit Sub
 
             Case DMode.Paint
@@ -269,7 +269,7 @@ Partial Public Class Form1
                     g.Dispose()
                 End If
 
-            Case Form1.DMode.Free
+            Case DMode.Free
 
                 ' A left drag never clears, so each move adds to one continuous stroke; without
                 ' the left button Umap is cleared and redrawn on every move, so only the latest
@@ -277,15 +277,11 @@ Partial Public Class Form1
                 If e.Button = MouseButtons.Left Then
 
                     If DrawTexture = True Then
-                        Dim g As Graphics = Graphics.FromImage(Umap)
                         Umap = Da.FreeDrawTexture(Umap, MB, Stroke)
                         canvas.Image = Umap
-                        g.Dispose()
                     Else
-                        Dim g As Graphics = Graphics.FromImage(Umap)
                         Umap = Da.FreeDrawColor(Umap, StrokeColor, Stroke)
                         canvas.Image = Umap
-                        g.Dispose()
                     End If
 
                 Else
@@ -353,7 +349,7 @@ Partial Public Class Form1
                     g.Dispose()
                 End If
 
-            Case Form1.DMode.Text
+            Case DMode.Text
 
 
                 ' Empty text draws nothing and leaves Umap as it is.
@@ -584,7 +580,7 @@ Partial Public Class Form1
                     If C.A = 0 And C.R = 0 And C.G = 0 And C.B = 0 Then
 
                     Else
-                        Bitmap.SetPixel(X, Y, Color.FromArgb(AlphaValue, Bitmap.GetPixel(X, Y).R, Bitmap.GetPixel(X, Y).G, Bitmap.GetPixel(X, Y).B))
+                        Bitmap.SetPixel(X, Y, Color.FromArgb(AlphaValue, C.R, C.G, C.B))
                     End If
 
                 Next
@@ -773,15 +769,11 @@ Partial Public Class Form1
 
             Case Col.fore
 
-                Dim New_Color As Color
-                New_Color = Color.FromArgb(CInt(V), CInt(FillColor.R), CInt(FillColor.G), CInt(FillColor.B))
-                FillColor = New_Color
+                FillColor = Color.FromArgb(V, FillColor.R, FillColor.G, FillColor.B)
                 L_Fill.BackColor = FillColor
 
             Case Col.stroke
-                Dim New_Color As Color
-                New_Color = Color.FromArgb(CInt(V), CInt(StrokeColor.R), CInt(StrokeColor.G), CInt(StrokeColor.B))
-                StrokeColor = New_Color
+                StrokeColor = Color.FromArgb(V, StrokeColor.R, StrokeColor.G, StrokeColor.B)
                 l_stroke.BackColor = StrokeColor
 
         End Select

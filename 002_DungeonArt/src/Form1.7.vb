@@ -49,7 +49,7 @@ Partial Public Class Form1
                 D4.Pushed = False
                 D5.Pushed = False
                 D6.Pushed = False
-                DrawModes = Form1.DMode.None
+                DrawModes = DMode.None
 
                 D0.Pushed = True
 
@@ -80,7 +80,7 @@ Partial Public Class Form1
                     Sf1.FileName = ""
 
 
-                    Dim i As Object
+                    Dim i As Integer
                     ' Collection indexes start at 1 and later items shift down after each Remove,
                     ' so clearing from the last index backwards removes every entry. This leaves
                     ' the undo history empty for the new map.
@@ -89,7 +89,7 @@ Partial Public Class Form1
                     Next
                     Mnu_Undo.Enabled = False
 
-                Catch Nullex As IndexOutOfRangeException
+                Catch ex As IndexOutOfRangeException
                     If g IsNot Nothing Then g.Dispose()
                     Exit Sub
                 Catch ex As Exception

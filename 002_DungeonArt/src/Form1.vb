@@ -66,8 +66,7 @@ Partial Public Class Form1
 #Region " Declarations  "
 
     ''' <summary>
-    ''' One As clause types every name in the list, so XX and YY are both Integer. The same holds
-    ''' for the Rectangle, Bitmap and Integer lists below.
+    ''' One As clause types every name in the list, so XX and YY are both Integer.
     ''' </summary>
     Dim XX, YY As Integer
 #End Region
@@ -84,8 +83,8 @@ Partial Public Class Form1
     Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
 
     ''' <summary>
-    ''' All five are Bitmap, despite the mixed list, and stay Nothing until assigned, so reading any
-    ''' of them earlier throws NullReferenceException.
+    ''' The four bitmaps stay Nothing until assigned, so reading any of them earlier throws
+    ''' NullReferenceException.
     ''' </summary>
     Dim MB As Bitmap
     Dim TX As Bitmap

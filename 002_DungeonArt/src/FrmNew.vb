@@ -14,9 +14,9 @@ Public Class FrmNew
     ''' <summary>
     ''' Call before OK is clicked, because the OK handler uses the stored form without a null check.
     ''' </summary>
-    Public Function Init(ByVal frm As Form1)
+    Public Sub Init(ByVal frm As Form1)
         Me.frm1 = frm
-    End Function
+    End Sub
     Private Sub TrackBar1_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TrackBar1.Scroll
         L_Width.Text = TrackBar1.Value
     End Sub

@@ -52,7 +52,6 @@ Public Class CreateManifest
     Overloads Sub SetControlsToFlatStyle(ByVal ccontrol As Control, Optional ByVal CallingForm As Form = Nothing, Optional ByVal bFirstRun As Boolean = False)
 
         Dim intCtrlIndex As Integer
-        Dim intTotalControlCount As Integer
         If bFirstRun = True Then
             For intCtrlIndex = 0 To CallingForm.Controls.Count - 1
                 ' Only types whose direct base is ButtonBase match, so a class derived from Button

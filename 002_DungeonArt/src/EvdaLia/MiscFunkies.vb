@@ -15,7 +15,7 @@ Namespace EvdaLia
     Public Class MiscFunkies
         'Searching for a file on the path.
         Declare Function SearchPath Lib "kernel32" _
- (ByVal tartPath As String, ByVal fileName As String, ByVal extension As String, ByVal bufferLength As Integer, ByVal buffer As System.Text.StringBuilder, ByVal filePart As String) As Integer
+ (ByVal path As String, ByVal fileName As String, ByVal extension As String, ByVal bufferLength As Integer, ByVal buffer As System.Text.StringBuilder, ByVal filePart As String) As Integer
 
         Declare Function GetWindowLong Lib "user32" (ByVal hWnd As Integer, ByVal nIndex As Integer) As Integer
         Declare Function SetWindowLong Lib "user32" (ByVal hWnd As Integer, ByVal nIndex As Integer, ByVal dwNewLong As Integer) As Integer
@@ -346,7 +346,7 @@ Namespace EvdaLia
         Shared Sub GetCollectionOfBitmaps(ByVal ListBox As System.Windows.Forms.ListBox, ByVal StrFileName As String)
             ListBox.Items.Clear()
             Dim StrArray() As String = Directory.GetFiles(StrFileName, "*.bmp")
-            Dim intLoopKey As Object
+            Dim intLoopKey As Integer
             For intLoopKey = 0 To StrArray.GetUpperBound(0)
                 StrArray(intLoopKey) = System.IO.Path.GetFileNameWithoutExtension(StrArray(intLoopKey))
                 ListBox.Items.Add(StrArray(intLoopKey))
