@@ -35,7 +35,7 @@ namespace DockingSuite
 
         #endregion
 
-        #region Contructors
+        #region Constructors
 
         /// <summary>
         /// The constructor for DockControl.

@@ -430,7 +430,7 @@ namespace DockingSuite
 			{
 				currentLayout = ((DockHost) this.Parent).LayoutInfo; 
 			}
-			//we have to add this pabel to the flatingpanels collection to handle it's position on screen like all panels.
+			//we have to add this panel to the FloatingPanels collection to handle it's position on screen like all panels.
 			currentLayout.FloatingPanels.Add(this);
 
 			this.Parent.Focus();
