@@ -4,11 +4,6 @@ Partial Public Class Form1
 
     Inherits System.Windows.Forms.Form
 
-    'Drawing Modes 
-
-
-    '** End of additional properties **
-
     Private Sub canvas_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles canvas.MouseMove
 
         ' Recorded before the mode switch so every Da call below sees the current cursor position,

@@ -7,10 +7,6 @@ Imports DungeonArt.EvdaLia
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     ''' <summary>
     ''' Keeps at most two undo snapshots: each call stores a copy of the given bitmap, and once the
     ''' third is added the oldest (Collection index 1) is dropped.

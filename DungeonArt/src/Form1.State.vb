@@ -35,9 +35,6 @@ Partial Public Class Form1
         MyBase.Dispose(disposing)
     End Sub
 
-    'Required by the Windows Form Designer
-
-
     Dim RMoveMode As MMode = MMode.MoveNone
     Dim StripUmap As New Bitmap(400, 400)
 
